@@ -140,10 +140,11 @@ Namespace CoreFoundation
             Return 0
         End Function
 
-        ' Opens the url in the system browser; a failure is logged, not thrown.
+        ' Opens the url in the system browser, by xdg-open: Mono does not hand a URL on to it itself.
+        ' A failure is logged, not thrown.
         Public Shared Sub OpenExplorer(ByVal strUrl As String)
             Try
-                Process.Start(strUrl)
+                Process.Start("xdg-open", """" & strUrl & """")
             Catch ex As Exception
                 LogException(ex.ToString, "OpenExplorer")
             End Try
