@@ -217,7 +217,7 @@ Public Class frmFeedback
     Private Sub ReloadSkinThread()
         Try
             CoreReses.Skin.Instance.GetSkin(True)
-            For Each frm As Form In Application.OpenForms
+            For Each frm As Form In New ArrayList(Application.OpenForms)
                 If TypeOf frm Is tbBaseGuiForm Then
                     DirectCast(frm, tbBaseGuiForm).OverridSkin()
                     Application.DoEvents()

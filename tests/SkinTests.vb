@@ -48,4 +48,18 @@ Public Class SkinTests
             Assert.True(frm.Visible)
         End Using
     End Sub
+    <Fact>
+    Public Sub FormOpenedDuringReloadLeavesTheLaterFormsReskinned()
+        Using frm = FeedbackWindow.Start(""), other As New tbBaseGuiForm(), opened As New Form()
+            Dim intPaints = 0
+            AddHandler other.Paint, Sub() intPaints += 1
+            other.Show()
+            FeedbackWindow.WaitFor(Function() intPaints > 0)
+            intPaints = 0
+            frm.BeginInvoke(New MethodInvoker(AddressOf opened.Show))
+            Send(frm, "", 61728, "ReloadSkin")
+            Assert.True(opened.Visible)
+            Assert.True(intPaints > 0)
+        End Using
+    End Sub
 End Class
