@@ -48,6 +48,7 @@ Public Class SkinTests
             Assert.True(frm.Visible)
         End Using
     End Sub
+
     <Fact>
     Public Sub FormOpenedDuringReloadLeavesTheLaterFormsReskinned()
         Using frm = FeedbackWindow.Start(""), other As New tbBaseGuiForm(), opened As New Form()
