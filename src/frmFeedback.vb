@@ -193,10 +193,8 @@ Public Class frmFeedback
         If m.Msg = &H4A Then
             If m.WParam.ToInt32() = 61728 Then
                 Try
-                    Dim game As New CoreFoundation.COPYDATASTRUCT
-                    Dim mytype As Type = game.GetType()
-                    game = DirectCast(m.GetLParam(mytype), CoreFoundation.COPYDATASTRUCT)
-                    Dim strReceiveData = game.lpData
+                    Dim copyData = DirectCast(m.GetLParam(GetType(CoreFoundation.COPYDATASTRUCT)), CoreFoundation.COPYDATASTRUCT)
+                    Dim strReceiveData = copyData.lpData
                     If strReceiveData = "ReloadSkin" Then
                         '切换皮肤
                         Me.ReloadSkinThread()
