@@ -95,16 +95,12 @@ Public Class frmFeedback
         Select Case CoreFoundation.Folder.AppType
             Case CoreFoundation.RunType.quameVik
                 strType = "2"
-                Exit Select
             Case CoreFoundation.RunType.iRem
                 strType = "5"
-                Exit Select
             Case CoreFoundation.RunType.iFun
                 strType = "6"
-                Exit Select
             Case CoreFoundation.RunType.mFun
                 strType = "8"
-                Exit Select
         End Select
         If strType = "1" Then
             If CoreFoundation.Common.VerIs30 OrElse CoreFoundation.Common.CompareVer(strAppVer, "3.0.0.0") >= 0 Then
